@@ -16,7 +16,7 @@ Public Class MemLocs
             If fields(1).StartsWith("r") AndAlso finish <= &H80000000L Then
                 Dim region() As Byte
                 Try
-                    region = Memory.Read(proc, start, finish - start)
+                    region = Memory.Read(proc, start, CInt(finish - start))
                 Catch ex As IOException
                     Continue For
                 End Try

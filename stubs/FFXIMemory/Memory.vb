@@ -20,13 +20,13 @@ Public Class Memory
         Return BitConverter.ToInt16(GetByteArray(2), 0)
     End Function
 
-    Friend Shared Function Read(ByVal proc As Process, ByVal address As Long, ByVal count As Long) As Byte()
+    Friend Shared Function Read(ByVal proc As Process, ByVal address As Long, ByVal count As Integer) As Byte()
         Using mem As New FileStream("/proc/" & proc.Id & "/mem", FileMode.Open, FileAccess.Read)
             mem.Seek(address, SeekOrigin.Begin)
-            Dim data(CInt(count) - 1) As Byte
+            Dim data(count - 1) As Byte
             Dim done As Integer = 0
             While done < count
-                Dim n As Integer = mem.Read(data, done, CInt(count) - done)
+                Dim n As Integer = mem.Read(data, done, count - done)
                 If n = 0 Then Throw New IOException("Cannot read " & count & " bytes at " & address)
                 done += n
             End While
