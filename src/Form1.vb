@@ -142,18 +142,20 @@ Public Class Form1
             _isLoadingProc = True
             cboProcess.BeginUpdate()
             Dim polProcs() As Process = Process.GetProcessesByName("pol")
+            Dim oldProcs() As Process = TryCast(cboProcess.DataSource, Process())
             cboProcess.DisplayMember = "MainWindowTitle"
             cboProcess.ValueMember = "ID"
             cboProcess.DataSource = polProcs
+            If oldProcs IsNot Nothing Then Array.ForEach(oldProcs, Sub(p) p.Dispose())
             ' The process list is rebound every tick, so the current client's id is selected again
             ' to keep it chosen while it still runs.
-            If _pol IsNot Nothing Then
+            If _pol IsNot Nothing AndAlso Not _pol.HasExited Then
                 cboProcess.SelectedValue = _pol.Id
             End If
             cboProcess.EndUpdate()
-            ' Attaching only when not yet attached stops the once-a-second tick from rebuilding
-            ' memory locations each time.
-            If _isAttached = False Then
+            ' Attaching only when not yet attached, or when the attached client has exited, stops the
+            ' once-a-second tick from rebuilding memory locations each time.
+            If _isAttached = False OrElse _pol.HasExited Then
                 AttachProcess(CInt(cboProcess.SelectedValue))
             End If
 
@@ -195,8 +197,6 @@ Public Class Form1
 
     Private Sub xRefreshData_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles xRefreshData.Click
         AttachProcess(CInt(cboProcess.SelectedValue))
-
-        GetData()
 
 
     End Sub
@@ -263,6 +263,7 @@ Public Class Form1
     ''' so moved or new items appear only after Reload Weapons.
     ''' </summary>
     Private Sub xCheckPoints_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles xCheckPoints.Click
+        If _isAttached = False Then Return
         _block = (New Memory(_pol, _base)).GetByteArray(3520)
         For Each w As weapons In _weapons
             w.WSPoints = BitConverter.ToUInt16(_block, w.Index + 16)

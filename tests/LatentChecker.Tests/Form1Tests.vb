@@ -16,13 +16,18 @@ Public Class Form1Tests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         If _form IsNot Nothing Then _form.Dispose()
-        For Each id As Integer In _clients
-            Process.GetProcessById(id).Kill()
-            ' A killed client stays a zombie named pol until this machine's init reaps it, and the
-            ' next test's Form1 would see it.
-            SpinWait.SpinUntil(Function() Not Directory.Exists("/proc/" & id), 30000)
+        For Each id As Integer In _clients.ToArray()
+            StopClient(id)
         Next
         Directory.Delete(_folder, True)
+    End Sub
+
+    Private Sub StopClient(ByVal id As Integer)
+        Process.GetProcessById(id).Kill()
+        ' A killed client stays a zombie named pol until this machine's init reaps it, and the
+        ' next test's Form1 would see it.
+        SpinWait.SpinUntil(Function() Not Directory.Exists("/proc/" & id), 30000)
+        _clients.Remove(id)
     End Sub
 
     ''' <summary>
@@ -99,15 +104,21 @@ Public Class Form1Tests
         ' With no client the list stays empty and nothing throws while the timer keeps trying.
         WaitFor(Function() False, seconds:=2)
         Assert.Empty(Rows())
-        StartClient("a.txt", "1 17742 120", "equip 0 0")
+        Dim a As Integer = StartClient("a.txt", "1 17742 120", "equip 0 0")
         Assert.True(WaitFor(Function() Rows().Length > 0))
         Assert.Equal({"Vorpal Sword|120|False"}, Rows())
+        ' When that client exits, the next one started is attached in its place.
+        StopClient(a)
+        StartClient("b.txt", "1 18120 55", "equip 0 0")
+        Assert.True(WaitFor(Function() Rows()(0) = "Radiant Lance|55|False"))
     End Sub
 
     <Fact>
     Public Sub ReloadWeaponsListsAnAddedWeapon()
-        StartClient("a.txt", "1 17742 120", "equip 0 0")
         ShowForm()
+        ' With no client, Reload Weapons fails to attach and reads nothing.
+        _form.xRefreshData.PerformClick()
+        StartClient("a.txt", "1 17742 120", "equip 0 0")
         Assert.True(WaitFor(Function() Rows().Length > 0))
         File.AppendAllLines(Path.Combine(_folder, "a.txt"), {"5 18944 9"})
         Assert.True(WaitFor(Function() Rows().Length = 2, AddressOf _form.xRefreshData.PerformClick))
@@ -116,8 +127,10 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub CheckPointsRereadsThePointsOfTheListedWeaponsOnly()
-        StartClient("a.txt", "1 17742 120", "equip 0 0")
         ShowForm()
+        ' Before any attach, Check Points has nothing to reread.
+        _form.xCheckPoints.PerformClick()
+        StartClient("a.txt", "1 17742 120", "equip 0 0")
         Assert.True(WaitFor(Function() Rows().Length > 0))
         File.WriteAllLines(Path.Combine(_folder, "a.txt"), {"1 17742 121", "5 18944 9", "equip 0 0"})
         Assert.True(WaitFor(Function() Rows()(0) = "Vorpal Sword|121|False", AddressOf _form.xCheckPoints.PerformClick))
