@@ -21,8 +21,9 @@ Public Class MemLocs
                     Continue For
                 End Try
                 For Each name As String In New String() {"INVENTORY", "EQUIPMENTINFO"}
+                    If locs.ContainsKey(name) Then Continue For
                     Dim at As Integer = Find(region, Text.Encoding.ASCII.GetBytes(name & ChrW(0)))
-                    If at >= 0 AndAlso Not locs.ContainsKey(name) Then locs(name) = CInt(start + at + name.Length + 1)
+                    If at >= 0 Then locs(name) = CInt(start + at + name.Length + 1)
                 Next
             End If
         Next
