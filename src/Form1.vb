@@ -63,12 +63,12 @@ Public Class Form1
     ''' </summary>
     Private Class weapons
 
-        Sub New(ByVal id As Integer, ByVal index As Integer, ByVal wspoints As Integer, ByVal name As String, ByVal equippped As Boolean)
+        Sub New(ByVal id As Integer, ByVal index As Integer, ByVal wspoints As Integer, ByVal name As String, ByVal equipped As Boolean)
             _id = id
             _index = index
             _wsPoints = wspoints
             _name = name
-            _equipped = equippped
+            _equipped = equipped
         End Sub
 
         Private _name As String
