@@ -12,9 +12,7 @@ Public Class Form1
     Private _block As Byte()
     Private _weapons As List(Of weapons)
     Private _id As Integer
-    Private points As Integer
     Private _slot As Integer
-    Private _found As Boolean
     Private _name As String
     Private _lvi As ListViewItem
     Private _equipIds As List(Of Integer)
@@ -230,7 +228,6 @@ Public Class Form1
             For Each entry As WeaponData In WeaponTable
                 If entry.id = _id Then
                     _name = entry.name
-                    _found = False
 
                     _slot = x + 1
 
